@@ -173,7 +173,7 @@ Retry:
                     Continue For
                 End If
 
-                If Not ReadWriteData(0, 6, onecard, IndataConfig(onecard)) Then
+                If Not ReadWriteData(0, 6, 4096 + onecard, IndataConfig(onecard)) Then
                     Select Case MsgBox(Info(Initial_Value.info_Text.写入数据失败), MsgBoxStyle.RetryCancel Or MsgBoxStyle.Critical Or MsgBoxStyle.Question)
                         Case MsgBoxResult.Retry
                             If onecard > 0 Then
@@ -189,6 +189,7 @@ Retry:
                         WriteConfig = False
                         FrmMain.StateToolStripProgressBar.Visible = False  '隐藏写入时的进度条
                         FrmMain.BtnCancel.Visible = False
+                        Exit Function
                     End If
                 End If
                 FrmMain.StateToolStripProgressBar.Value = onecard * 100 / (IndataConfig.GetLongLength(0) - 1)

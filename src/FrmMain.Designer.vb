@@ -20,6 +20,9 @@ Partial Class FrmMain
         Me.ToolStrip1 = New System.Windows.Forms.ToolStrip()
         Me.ModAddrToolStripLabel = New System.Windows.Forms.ToolStripLabel()
         Me.ModAddrToolStripComboBox = New System.Windows.Forms.ToolStripComboBox()
+        Me.RConfigToolStripButton = New System.Windows.Forms.ToolStripButton()
+        Me.WConfigToolStripButton = New System.Windows.Forms.ToolStripButton()
+        Me.SaveToolStripButton = New System.Windows.Forms.ToolStripButton()
         Me.StatusStrip1 = New System.Windows.Forms.StatusStrip()
         Me.StateToolStripProgressBar = New System.Windows.Forms.ToolStripProgressBar()
         Me.BtnCancel = New System.Windows.Forms.Button()
@@ -32,12 +35,15 @@ Partial Class FrmMain
         '
         'ToolStrip1
         '
-        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ModAddrToolStripLabel, Me.ModAddrToolStripComboBox})
+        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ModAddrToolStripLabel, Me.ModAddrToolStripComboBox, Me.RConfigToolStripButton, Me.WConfigToolStripButton, Me.SaveToolStripButton})
         Me.ToolStrip1.Name = "ToolStrip1"
         Me.ModAddrToolStripLabel.Text = "通讯地址"
         Me.ModAddrToolStripComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.ModAddrToolStripComboBox.Name = "ModAddrToolStripComboBox"
         Me.ModAddrToolStripComboBox.Size = New System.Drawing.Size(60, 25)
+        Me.RConfigToolStripButton.Text = "读取配置"
+        Me.WConfigToolStripButton.Text = "写入配置"
+        Me.SaveToolStripButton.Text = "保存配置"
         '
         'StatusStrip1
         '
@@ -87,6 +93,9 @@ Partial Class FrmMain
     Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
     Friend WithEvents ModAddrToolStripLabel As System.Windows.Forms.ToolStripLabel
     Friend WithEvents ModAddrToolStripComboBox As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents RConfigToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents WConfigToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SaveToolStripButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
     Friend WithEvents StateToolStripProgressBar As System.Windows.Forms.ToolStripProgressBar
     Friend WithEvents BtnCancel As System.Windows.Forms.Button

@@ -1,6 +1,7 @@
 Public Class FrmMain
     Private Sub FrmMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         TreeView1.Nodes.Add("实时数据").Tag = frmWatch
+        TreeView1.Nodes.Add("参数配置").Tag = frmConfig
         SysInit()
         ModAddrToolStripComboBox.SelectedIndex = ModAddr - 1
         OpenCom()
@@ -32,5 +33,25 @@ Public Class FrmMain
         fr.Dock = DockStyle.Fill
         PanelPage.Controls.Add(fr)
         fr.Show()
+    End Sub
+
+    Private Sub RConfigToolStripButton_Click(sender As Object, e As EventArgs) Handles RConfigToolStripButton.Click
+        ComCmd.RConfig = True
+    End Sub
+
+    Private Sub WConfigToolStripButton_Click(sender As Object, e As EventArgs) Handles WConfigToolStripButton.Click
+        ComCmd.WConfig = True
+    End Sub
+
+    Private Sub SaveToolStripButton_Click(sender As Object, e As EventArgs) Handles SaveToolStripButton.Click
+        Using Dialog As New SaveFileDialog With {.Filter = "*.hgm|*.hgm"}
+            If Dialog.ShowDialog() = DialogResult.OK Then
+                MsgBox(Info(If(SaveFile(Dialog.FileName), info_Text.文件保存成功, info_Text.文件保存失败)), vbInformation, Info(info_Text.提示))
+            End If
+        End Using
+    End Sub
+
+    Private Sub BtnCancel_Click(sender As Object, e As EventArgs) Handles BtnCancel.Click
+        CancelFlag = 0
     End Sub
 End Class

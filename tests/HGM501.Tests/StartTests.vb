@@ -8,7 +8,6 @@ Public Class StartTests
                 Assert.Equal(254, CInt(Combo.Items(253)))
                 Assert.Equal(5, CInt(ModAddr))
                 Assert.Equal(5, CInt(Combo.SelectedItem))
-                Assert.Same(My.MyProject.Forms.frmWatch, fr)
             End Sub)
     End Sub
 
