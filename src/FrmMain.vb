@@ -2,6 +2,7 @@ Public Class FrmMain
     Private Sub FrmMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         TreeView1.Nodes.Add("实时数据").Tag = frmWatch
         TreeView1.Nodes.Add("参数配置").Tag = frmConfig
+        TreeView1.Nodes.Add("校准").Tag = frmJZ
         SysInit()
         ModAddrToolStripComboBox.SelectedIndex = ModAddr - 1
         OpenCom()

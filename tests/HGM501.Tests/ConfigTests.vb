@@ -1,9 +1,4 @@
 Public Class ConfigTests
-    'Shows a page of TreeView1: 0 实时数据, 1 参数配置
-    Private Shared Sub ShowPage(ByVal Index As Integer)
-        My.MyProject.Forms.FrmMain.TreeView1.SelectedNode = My.MyProject.Forms.FrmMain.TreeView1.Nodes(Index)
-    End Sub
-
     'The configuration page showing Values, as after a read
     Private Shared Function ConfigPage(ByVal Values() As UShort) As frmConfig
         ShowPage(0)
@@ -12,11 +7,9 @@ Public Class ConfigTests
         Return My.MyProject.Forms.frmConfig
     End Function
 
-    'The module's 23 configuration parameters, read through ReadModConfig
+    'The module's 23 configuration parameters
     Private Shared Function ModuleConfig() As UShort()
-        Dim Values(22) As UShort
-        Assert.True(ReadModConfig(Values, 4096))
-        Return Values
+        Return ModuleRegisters(4096, 23)
     End Function
 
     'Clicks 写入配置 and runs the state machine from case 4 on, answering the password dialog with Passwords

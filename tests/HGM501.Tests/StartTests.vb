@@ -22,9 +22,7 @@ Public Class StartTests
                 Assert.Equal(1520, CInt(RunTimeH))
                 Assert.Equal(37, CInt(RunTimeM))
                 Dim Page = My.MyProject.Forms.frmWatch
-                While Page.Timer1.Enabled
-                    Application.DoEvents()
-                End While
+                WaitFor(Function() Not Page.Timer1.Enabled)
                 Assert.Contains("模块软件版本 = v1.3", Page.ListBox1.Items.Cast(Of String))
                 Assert.Contains("运行时间 = 1520:37", Page.ListBox1.Items.Cast(Of String))
             End Sub)

@@ -36,6 +36,27 @@ Module Ui
         If Failure IsNot Nothing Then ExceptionDispatchInfo.Capture(Failure).Throw()
     End Sub
 
+    'Shows a page of TreeView1: 0 实时数据, 1 参数配置, 2 校准
+    Public Sub ShowPage(ByVal Index As Integer)
+        My.MyProject.Forms.FrmMain.TreeView1.SelectedNode = My.MyProject.Forms.FrmMain.TreeView1.Nodes(Index)
+    End Sub
+
+    'Count of the module's registers from Start, read through ReadModConfig
+    Public Function ModuleRegisters(ByVal Start As UShort, ByVal Count As Integer) As UShort()
+        Dim Values(Count - 1) As UShort
+        Assert.True(ReadModConfig(Values, Start))
+        Return Values
+    End Function
+
+    'Handles the program's messages until Done holds (at most 5 s)
+    Public Sub WaitFor(ByVal Done As Func(Of Boolean))
+        Dim Clock = Stopwatch.StartNew()
+        While Not Done() AndAlso Clock.ElapsedMilliseconds < 5000
+            Application.DoEvents()
+        End While
+        Assert.True(Done())
+    End Sub
+
     'Runs Work while a timer answers the dialogs it shows: each password dialog with the next of Passwords
     '(Nothing: Cancel), each message box closed; returns the messages shown.
     Public Function Answering(ByVal Work As Action, ParamArray Passwords() As String) As List(Of String)
