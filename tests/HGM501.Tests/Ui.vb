@@ -8,17 +8,18 @@ Module Ui
     Private ReadOnly Thread As Threading.Thread = StartThread()
 
     Private Function StartThread() As Threading.Thread
-        Dim Loop_ As New Threading.Thread(Sub()
-                                    My.Settings.ModAddr = 5
-                                    My.MyProject.Forms.FrmMain.Show()
-                                    My.MyProject.Forms.FrmMain.TmrWork.Stop()
-                                    For Each Action In Work.GetConsumingEnumerable()
-                                        Action()
-                                    Next
-                                End Sub) With {.IsBackground = True}
-        Loop_.SetApartmentState(Threading.ApartmentState.STA)
-        Loop_.Start()
-        Return Loop_
+        Dim Program As New Threading.Thread(
+            Sub()
+                My.Settings.ModAddr = 5
+                My.MyProject.Forms.FrmMain.Show()
+                My.MyProject.Forms.FrmMain.TmrWork.Stop()
+                For Each Action In Work.GetConsumingEnumerable()
+                    Action()
+                Next
+            End Sub) With {.IsBackground = True}
+        Program.SetApartmentState(Threading.ApartmentState.STA)
+        Program.Start()
+        Return Program
     End Function
 
     Public Sub Run(ByVal Test As Action)
