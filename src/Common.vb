@@ -218,13 +218,14 @@ Retry:
         End If
         ModPassword = InData(4)
         If ModPassword <> InputPassword Then                '控制器密码与输入的密码不符
-            Dim PwForm As New InPW                    '显示输入密码窗口
-            If PwForm.ShowDialog = System.Windows.Forms.DialogResult.OK Then       '密码输入正确
-                InputPassword = ModPassword
-                Return ReadPWResult.密码正确
-            Else                                    '密码输入不正确
-                Return ReadPWResult.密码错误
-            End If
+            Using PwForm As New InPW                    '显示输入密码窗口
+                If PwForm.ShowDialog = System.Windows.Forms.DialogResult.OK Then       '密码输入正确
+                    InputPassword = ModPassword
+                    Return ReadPWResult.密码正确
+                Else                                    '密码输入不正确
+                    Return ReadPWResult.密码错误
+                End If
+            End Using
         Else
             Return ReadPWResult.密码正确
         End If
@@ -413,7 +414,7 @@ Retry_0:
             End If
         Loop While RetryNum > 0
 
-        If DataLeng > OneLeng And FunNum <> 1 And FunNum <> 5 And FunNum <> 6 Then
+        If ReadWriteData And DataLeng > OneLeng And FunNum <> 1 And FunNum <> 5 And FunNum <> 6 Then
             TempData += OneLeng                           '修改数据的起始地址
             DataLeng -= OneLeng                           '修改剩余的数据个数
             ByteNum = 0
@@ -530,11 +531,11 @@ Err:
 
     '将一个带符号的数值转换为带符号的小数（如-10612 将变为-106.12）
     Public Function Calc_Point(ByVal Data As UInt16) As String
-        If Math.Abs(Common.Cint16(Data)) <= 999 Then
+        If Math.Abs(CInt(Common.Cint16(Data))) <= 999 Then
             Calc_Point = Format((Common.Cint16(Data) / 100), "0.00")
-        ElseIf Math.Abs(Common.Cint16(Data)) <= 9999 Then
+        ElseIf Math.Abs(CInt(Common.Cint16(Data))) <= 9999 Then
             Calc_Point = Format((Common.Cint16(Data) / 100), "0.0")
-        ElseIf Math.Abs(Common.Cint16(Data)) <= 99999 Then
+        ElseIf Math.Abs(CInt(Common.Cint16(Data))) <= 99999 Then
             Calc_Point = Common.Cint16(Data) \ 100
         Else
             Calc_Point = "--"

@@ -114,8 +114,8 @@ Module HGM501
                             FrmMain.BtnCancel.Visible = True
                             If WriteConfig() Then
                                 MsgBox(Info(Initial_Value.info_Text.模块配置写入完成), vbInformation, Info(Initial_Value.info_Text.提示))
+                                IndataConfig.CopyTo(ModConfig, 0) '将读取到的配置数据复制到模块配置数据数组中
                             End If
-                            IndataConfig.CopyTo(ModConfig, 0) '将读取到的配置数据复制到模块配置数据数组中
                             CancelFlag = 1
                             ComCmd.WConfig = False
                     End Select

@@ -42,6 +42,25 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub ModbusReadFailsWhenOneOfItsFramesGetsNoAnswer()
+        Run(Sub()
+                Dim FirstFrame As Byte = If(YzCode = &HFF, 1, YzCode + 1)
+                'Every answer to the first of the read's two frames (93 and 7 registers) is lost on the link
+                Using Drop As New Timer With {.Interval = 10}
+                    AddHandler Drop.Tick, Sub() If YzCode = FirstFrame Then USB_HID.WriteReport({0})
+                    Drop.Start()
+                    Assert.False(ReadWriteData(ModAddr, 3, 0, 100))
+                End Using
+                Assert.True(ComData_Err)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PointValueOfTheLowestNumber()
+        Assert.Equal("-327", Calc_Point(&H8000))
+    End Sub
+
+    <Fact>
     Public Sub PasswordDialogRefusesAWrongPasswordAndTakesTheRightOne()
         Run(Sub()
                 InputPassword = -1
