@@ -57,7 +57,7 @@ Module Common
     ''' <returns>是否成功保存文件</returns>
     ''' <remarks></remarks>
     Public Function SaveFile(ByVal FileName As String) As Boolean
-        Dim fn As Integer = Nothing
+        Dim fn As Integer
         Dim i As Integer = 0
         Try
             SaveFile = False
@@ -75,14 +75,10 @@ Module Common
                     SW.WriteLine(" = " & IndataConfig(i))
                 Next
             End Using  '关闭记录文件
-            Dim filenum(0) As Integer
-            filenum(0) = fn
-            FileClose(filenum)
+            FileClose(fn)
             SaveFile = True
         Catch ex As Exception
-            Dim filenum(0) As Integer
-            filenum(0) = fn
-            FileClose(filenum)
+            FileClose(fn)
             SaveFile = False
         End Try
     End Function
