@@ -7,7 +7,7 @@ Module HGM501
     Public Sub Works()
         ReDim IndataConfig(22)
         ReDim ModConfig(22)
-        ReDim BitData(1 + IIf(ModuleModel < 6, 1, 0) - 1)
+        ReDim BitData(IIf(ModuleModel < 6, 1, 0))
         ReDim RealTimeData(26)
         IndataConfig_Init()
         InitConfig.CopyTo(IndataConfig, 0) '初始化配置信息
