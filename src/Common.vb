@@ -522,7 +522,7 @@ Err:
     End Sub
     '将二进制位的内容转化为指定的bit数据
     Public Function BitState(ByVal Data As UInt16, ByVal D As UInt16) As Boolean
-        BitState = IIf((Data >> (D Mod 8) And &H1) = 1, True, False)
+        BitState = (Data >> (D Mod 8) And &H1) = 1
     End Function
 
     '将一个带符号的数值转换为带符号的小数（如-10612 将变为-106.12）
