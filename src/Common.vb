@@ -527,12 +527,12 @@ Err:
 
     '将一个带符号的数值转换为带符号的小数（如-10612 将变为-106.12）
     Public Function Calc_Point(ByVal Data As UInt16) As String
-        If Math.Abs(CInt(Common.Cint16(Data))) <= 999 Then
-            Calc_Point = Format((Common.Cint16(Data) / 100), "0.00")
-        ElseIf Math.Abs(CInt(Common.Cint16(Data))) <= 9999 Then
-            Calc_Point = Format((Common.Cint16(Data) / 100), "0.0")
-        ElseIf Math.Abs(CInt(Common.Cint16(Data))) <= 99999 Then
-            Calc_Point = Common.Cint16(Data) \ 100
+        If Math.Abs(CInt(Cint16(Data))) <= 999 Then
+            Calc_Point = Format((Cint16(Data) / 100), "0.00")
+        ElseIf Math.Abs(CInt(Cint16(Data))) <= 9999 Then
+            Calc_Point = Format((Cint16(Data) / 100), "0.0")
+        ElseIf Math.Abs(CInt(Cint16(Data))) <= 99999 Then
+            Calc_Point = Cint16(Data) \ 100
         Else
             Calc_Point = "--"
         End If
