@@ -136,7 +136,7 @@ Module HGM501
 
                 '用户点击写入按钮
                 If ComCmd.WriteJZData <> 0 Then
-                    '------------------------------ 新增：写模块密码 -------------------------------
+                    '------------------------------ 写模块密码 -------------------------------
                     Select Case ReadModulePassword(ModAddr) '从模块读取密码
                         Case ReadPWResult.通讯失败 '读取模块密码失败
                             ComCmd.WriteJZData = 0 '结束写入流程
